@@ -65,7 +65,7 @@ Public Class Form1
 
     ' Metoda która przerządza tryby dyskusji
     Private Sub fdyskutuj()
-        Dim akcja As String = getURL("http://api.council-votes.example/v5/dyskutuj.asp", "")
+        Dim akcja As String = getURL(My.Settings.serwer & "v5/dyskutuj.asp", "")
         If akcja = "1" Then
             My.Computer.Audio.Play(My.Resources.Zgloszono_sie_do_dyskusji, AudioPlayMode.Background)
             pokaz_komunikat("Zgłoszono się do dyskusji")
@@ -77,7 +77,7 @@ Public Class Form1
     End Sub
 
     Private Sub oddaj_glos(void, vokod, vonazwa)
-        If getURL("http://api.council-votes.example/streamer/votenew.asp", "kto=" & uid & "&kod=" & gkod & "&gid=" & gid & "&glos=" & void & "&okod=" & vokod) = "ok" Then
+        If getURL(My.Settings.serwer & "streamer/votenew.asp", "kto=" & uid & "&kod=" & gkod & "&gid=" & gid & "&glos=" & void & "&okod=" & vokod) = "ok" Then
             Select Case LCase(vonazwa)
                 Case "za"
                     My.Computer.Audio.Play(My.Resources.Zaglosowano_ZA, AudioPlayMode.Background)
@@ -150,7 +150,7 @@ Public Class Form1
     Public Sub inicjuj()
         My.Computer.Audio.Play(My.Resources.Witamy_w_systemie_ralreRo, AudioPlayMode.Background)
         pokaz_komunikat("Witamy w systemie ralreRo")
-        otworz_url("http://api.council-votes.example/streamer/blind.asp")
+        otworz_url(My.Settings.serwer & "streamer/blind.asp")
         Me.WindowState = FormWindowState.Minimized
     End Sub
 

@@ -3,7 +3,7 @@ Public Class LoginForm1
                          ByVal e As System.EventArgs) Handles OK.Click
         Dim odpowiedz As String
         If UsernameTextBox.Text <> "" And PasswordTextBox.Text <> "" Then
-            odpowiedz = getURL("https://tablet.example/moduly/applogin.asp", "auto=1 & email=" & Uri.EscapeDataString(UsernameTextBox.Text) & "&pass=" & Uri.EscapeDataString(PasswordTextBox.Text))
+            odpowiedz = getURL(My.Settings.serwer_logowania & "moduly/applogin.asp", "auto=1 & email=" & Uri.EscapeDataString(UsernameTextBox.Text) & "&pass=" & Uri.EscapeDataString(PasswordTextBox.Text))
             ' Substring checks: any reply containing "ok" and "#" passes, while the "error"
             ' returned by getURL fails both.
             If InStr(odpowiedz, "ok") <> 0 And InStr(odpowiedz, "#") <> 0 Then

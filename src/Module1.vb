@@ -64,7 +64,7 @@ Module Module1
     ''' </summary>
     Public Sub autologuj(ByVal uid As Integer, ByVal autoklucz As String)
         Dim odpowiedz As String
-        odpowiedz = getURL("https://tablet.example/moduly/applogin.asp", "auto=1 & uid=" & uid & "&autokod=" & Uri.EscapeDataString(If(autoklucz, "")))
+        odpowiedz = getURL(My.Settings.serwer_logowania & "moduly/applogin.asp", "auto=1 & uid=" & uid & "&autokod=" & Uri.EscapeDataString(If(autoklucz, "")))
         If InStr(odpowiedz, "ok") <> 0 And InStr(odpowiedz, "#") <> 0 Then
             loguj(odpowiedz)
         Else
@@ -74,7 +74,7 @@ Module Module1
         End If
     End Sub
     ''' <summary>
-    ''' Needs at least eight "#"-separated fields, since index 7 is read here.
+    ''' Needs at least nine "#"-separated fields, since index 8 (the key) is read here.
     ''' </summary>
     Public Sub loguj(ByVal odpowiedz As String)
         Dim dane_uz As String()
@@ -84,7 +84,7 @@ Module Module1
         rid = dane_uz(3) 'rola
         kid = dane_uz(5) 'komitet
         ukod = dane_uz(6) 'pseudonim
-        autokod = dane_uz(7)
+        autokod = dane_uz(8)
 
         Form1.ToolStripMenuItem1.Visible = False
         Form1.ZamknijAplikacjęToolStripMenuItem.Visible = True
