@@ -5,8 +5,9 @@
 Module Server
     ' e-mail, password, uid, name, surname, role id, committee id, pseudonym
     Private members As New List(Of String())
-    ' the sign-in key given to each uid
+    ' the sign-in key given to each uid, kept in klucze.txt so that a restart keeps them
     Private keys As New Dictionary(Of String, String)
+    Private ReadOnly klucze As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "klucze.txt")
     ' the uids that asked to speak
     Private speakers As New HashSet(Of String)
     ' the open vote: its id, code and question, and its choices (id, code, name)
@@ -17,6 +18,11 @@ Module Server
         For Each line In File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "members.txt"))
             If line <> "" And Not line.StartsWith("#") Then members.Add(line.Split(";"c))
         Next
+        If File.Exists(klucze) Then
+            For Each line In File.ReadAllLines(klucze)
+                keys(line.Split(";"c)(0)) = line.Split(";"c)(1)
+            Next
+        End If
         If args.Length > 1 Then
             Dim rnd As New Random()
             gid = rnd.Next(100, 1000).ToString()
@@ -81,7 +87,10 @@ Module Server
         Dim m As String() = Nothing
         If Pole(pola, "email") <> "" Then
             m = members.Find(Function(x) x(0) = Pole(pola, "email") And x(1) = Pole(pola, "pass"))
-            If m IsNot Nothing Then keys(m(2)) = Guid.NewGuid().ToString("N")
+            If m IsNot Nothing Then
+                keys(m(2)) = Guid.NewGuid().ToString("N")
+                File.WriteAllLines(klucze, keys.Select(Function(k) k.Key & ";" & k.Value))
+            End If
         ElseIf Pole(pola, "autokod") <> "" Then
             m = members.Find(Function(x) x(2) = Pole(pola, "uid") AndAlso keys.ContainsKey(x(2)) AndAlso keys(x(2)) = Pole(pola, "autokod"))
         End If
