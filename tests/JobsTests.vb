@@ -168,12 +168,13 @@ Public Class JobsTests
         Dim form = Start()
         Sign_in("jan.kowalski@example.org", "tajne123")
         ' fewer lines than a vote needs: nothing opens and nothing is sent
-        form.glosowanie(1, "Pytanie" & vbNewLine & "1" & vbNewLine & "kod" & vbNewLine & "1#@a#@za" & vbNewLine & "2#@b#@przeciw" & vbNewLine)
+        Dim vote As String = Join({"Pytanie", "1", "kod", "1#@a#@za", "2#@b#@przeciw"}, vbNewLine) & vbNewLine
+        form.glosowanie(1, vote)
         Hot_key(form, 3)
         Assert.DoesNotContain("votenew.asp", console.ToString())
         Assert.Equal("Brak aktywnych głosowań", Box())
         ' a vote the server does not know: it refuses
-        form.glosowanie(1, "Pytanie" & vbNewLine & "1" & vbNewLine & "kod" & vbNewLine & "1#@a#@za" & vbNewLine & "2#@b#@przeciw" & vbNewLine & "3#@c#@wstrzymuję się" & vbNewLine)
+        form.glosowanie(1, vote & "3#@c#@wstrzymuję się" & vbNewLine)
         Forms.komunikat.komunikator.Text = ""
         Hot_key(form, 3)
         Assert.Contains("votenew.asp", console.ToString())
