@@ -86,6 +86,12 @@ Public Class JobsTests
         Return login
     End Function
 
+    Private Function Signed_in() As miriVo.Form1
+        Dim form = Start()
+        Sign_in("jan.kowalski@example.org", "tajne123")
+        Return form
+    End Function
+
     ' A hot key as Windows delivers it: WM_HOTKEY with its id, to Form1's WndProc.
     Private Sub Hot_key(form As miriVo.Form1, id As Integer)
         Dim m As Message = Message.Create(form.Handle, &H312, New IntPtr(id), IntPtr.Zero)
@@ -150,8 +156,7 @@ Public Class JobsTests
 
     <Fact>
     Public Sub Votes_with_F1_in_the_open_vote()
-        Dim form = Start()
-        Sign_in("jan.kowalski@example.org", "tajne123")
+        Dim form = Signed_in()
         Dim page As String = New Net.WebClient() With {.Encoding = Text.Encoding.UTF8}.DownloadString(
             Settings.Default.serwer & "streamer/blind.asp?uid=12")
         ' the browser's part: the page's script calls window.external.glosowanie(gid, text)
@@ -165,8 +170,7 @@ Public Class JobsTests
 
     <Fact>
     Public Sub F1_without_an_open_vote_says_there_is_none()
-        Dim form = Start()
-        Sign_in("jan.kowalski@example.org", "tajne123")
+        Dim form = Signed_in()
         ' fewer lines than a vote needs: nothing opens and nothing is sent
         Dim vote As String = Join({"Pytanie", "1", "kod", "1#@a#@za", "2#@b#@przeciw"}, vbNewLine) & vbNewLine
         form.glosowanie(1, vote)
@@ -183,8 +187,7 @@ Public Class JobsTests
 
     <Fact>
     Public Sub F5_asks_to_speak_then_withdraws()
-        Dim form = Start()
-        Sign_in("jan.kowalski@example.org", "tajne123")
+        Dim form = Signed_in()
         Hot_key(form, 7)
         Assert.Equal("Zgłoszono się do dyskusji", Box())
         Hot_key(form, 7)

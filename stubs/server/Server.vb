@@ -110,7 +110,7 @@ Module Server
                 tekst &= String.Join("#@", c) & vbCrLf
             Next
             tekst = tekst.Replace("\", "\\").Replace("""", "\""").Replace(vbCr, "\r").Replace(vbLf, "\n")
-            html &= "<p>" & WebUtility.HtmlEncode(question) & "</p><script>window.external.glosowanie(" & gid & ", """ & tekst & """);</script>"
+            html &= "<script>window.external.glosowanie(" & gid & ", """ & tekst & """);</script>"
         End If
         Return html & "</body></html>"
     End Function
