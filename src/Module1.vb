@@ -54,7 +54,11 @@ Module Module1
             sr.Close()
             respStream.Close()
             response.Close()
+        Catch ex As WebException When ex.Response IsNot Nothing
+            ex.Response.Close()
+            getURL = "error"
         Catch
+            If response IsNot Nothing Then response.Close()
             getURL = "error"
         End Try
     End Function

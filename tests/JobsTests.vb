@@ -122,6 +122,9 @@ Public Class JobsTests
         Assert.Equal("Witamy w systemie ralreRo", Box())
         Assert.Equal(12, Settings.Default.uid)
         Assert.NotEqual("", Settings.Default.autoklucz)
+        ' the member's page and the requests carry the session's code and ids: the shipped addresses are HTTPS
+        Dim shipped = Xml.Linq.XDocument.Load(GetType(miriVo.Form1).Assembly.Location & ".config")
+        Assert.All(shipped.Descendants("value"), Sub(v) Assert.StartsWith("https://", v.Value))
     End Sub
 
     <Fact>

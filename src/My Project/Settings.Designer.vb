@@ -68,7 +68,7 @@ Namespace My
         End Property
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
-         Global.System.Configuration.DefaultSettingValueAttribute("http://api.council-votes.example/")> _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://api.council-votes.example/")> _
         Public ReadOnly Property serwer() As String
             Get
                 Return CType(Me("serwer"), String)
