@@ -140,7 +140,6 @@ Public Class Form1
         Dim lnrnd As Integer
         Randomize()
         lnrnd = Int(1000000 * Rnd())
-        lnrnd = CInt(CStr(lnrnd))
         browser.Visible = True
         Dim url As String = adres & "?ukod=" & ukod & "&kid=" & kid & "&uid=" & uid & "&lnrnd=" & lnrnd
         browser.Navigate(url)

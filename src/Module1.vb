@@ -30,7 +30,6 @@ Module Module1
         Randomize()
         ' Rnd is below 1, so the value is 0 to 999999 and varies between requests.
         rndnr = Int(1000000 * Rnd())
-        rndnr = CStr(rndnr)
         req.Method = "POST"
         ' Before sign-in these are 0 and "", so the server receives empty identity fields.
         Dim fulldane As String = "ukod=" & ukod & "&rid=" & rid & "&kid=" & kid & "&uid=" & uid & "&lnrnd=" & rndnr & "&" & dane
