@@ -44,8 +44,7 @@ Public Class Form1
     ' Metoda odbierająca sygnały od klawiszy
     Protected Overrides Sub WndProc(ByRef m As Message)
         If m.Msg = WM_HOTKEY Then
-            Dim id As IntPtr = m.WParam
-            handlekey(id.ToString())
+            handlekey(m.WParam.ToInt32())
         End If
 
         MyBase.WndProc(m)
@@ -53,7 +52,7 @@ Public Class Form1
 
     ' Menedżer klawiszy
     Private Sub handlekey(id As Integer)
-        If id = "7" Then
+        If id = 7 Then
             fdyskutuj()
         ElseIf onazwa(id) <> "" Then
             oddaj_glos(oid(id), okod(id), onazwa(id))

@@ -94,7 +94,7 @@ Public Class JobsTests
 
     ' A hot key as Windows delivers it: WM_HOTKEY with its id, to Form1's WndProc.
     Private Sub Hot_key(form As miriVo.Form1, id As Integer)
-        Dim m As Message = Message.Create(form.Handle, &H312, New IntPtr(id), IntPtr.Zero)
+        Dim m As Message = Message.Create(form.Handle, miriVo.Form1.WM_HOTKEY, New IntPtr(id), IntPtr.Zero)
         GetType(miriVo.Form1).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, New Object() {m})
     End Sub
 
