@@ -16,15 +16,14 @@ Public Class LoginForm1
 
 
     ''' <summary>
-    ''' Handles GotFocus, not TextChanged, so every return to the box clears it and replays the
-    ''' prompt.
+    ''' Every return to the box clears it and replays the prompt.
     ''' </summary>
-    Private Sub UsernameTextBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles UsernameTextBox.GotFocus
+    Private Sub UsernameTextBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles UsernameTextBox.GotFocus
         UsernameTextBox.Text = ""
         My.Computer.Audio.Play(My.Resources.Wprowadz_login, AudioPlayMode.Background)
     End Sub
 
-    Private Sub PasswordTextBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PasswordTextBox.GotFocus
+    Private Sub PasswordTextBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles PasswordTextBox.GotFocus
         PasswordTextBox.Text = ""
         My.Computer.Audio.Play(My.Resources.Wprowadz_haslo, AudioPlayMode.Background)
     End Sub
