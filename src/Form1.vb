@@ -18,7 +18,7 @@ Public Class Form1
                                                         ByVal id As Int32) As Int32
 
 
-    Private Sub ToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem1.Click
+    Private Sub ZalogujSięToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ZalogujSięToolStripMenuItem.Click
         LoginForm1.ShowDialog()
     End Sub
 

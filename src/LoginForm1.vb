@@ -43,7 +43,7 @@ Public Class LoginForm1
         ukod = dane_uz(6) 'pseudonim
         autokod = dane_uz(8) 'zmiana 20131020
 
-        Form1.ToolStripMenuItem1.Visible = False
+        Form1.ZalogujSięToolStripMenuItem.Visible = False
         Form1.ZamknijAplikacjęToolStripMenuItem.Visible = True
         Form1.ToolStripStatusLabel1.Text = imie
 

@@ -89,7 +89,7 @@ Module Module1
         ukod = dane_uz(6) 'pseudonim
         autokod = dane_uz(8)
 
-        Form1.ToolStripMenuItem1.Visible = False
+        Form1.ZalogujSięToolStripMenuItem.Visible = False
         Form1.ZamknijAplikacjęToolStripMenuItem.Visible = True
         Form1.ToolStripStatusLabel1.Text = imie
 

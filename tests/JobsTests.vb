@@ -106,7 +106,7 @@ Public Class JobsTests
     Public Sub Starts_signed_out()
         Dim form = Start()
         Assert.Equal("ralreRo Klient", form.Text)
-        Assert.True(form.ToolStripMenuItem1.Available)
+        Assert.True(form.ZalogujSięToolStripMenuItem.Available)
         Assert.False(form.ZamknijAplikacjęToolStripMenuItem.Available)
         Assert.Equal("Zaloguj się...", form.ToolStripStatusLabel1.Text)
     End Sub
@@ -117,7 +117,7 @@ Public Class JobsTests
         Dim login = Sign_in("jan.kowalski@example.org", "tajne123")
         Assert.True(login.IsDisposed)
         Assert.Equal("Jan", form.ToolStripStatusLabel1.Text)
-        Assert.False(form.ToolStripMenuItem1.Available)
+        Assert.False(form.ZalogujSięToolStripMenuItem.Available)
         Assert.True(form.ZamknijAplikacjęToolStripMenuItem.Available)
         Assert.Equal("Witamy w systemie ralreRo", Box())
         Assert.Equal(12, Settings.Default.uid)
